@@ -226,7 +226,7 @@ Public Class frmRegister
     End Function
     Private Function DecryptPlus(ByVal strSection As String, ByVal strKey As String) As String
         Dim m_security As New Security
-        Dim strResult As String = m_security.Decrypt(m_entitygeneral.Item(strSection, strKey))
+        Dim strResult As String = m_security.Decrypt(m_entitygeneral(strSection, strKey))
         Return strResult
     End Function
     ''' <summary>
