@@ -364,7 +364,7 @@ Public Class frmRegister
         If openFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             fileLoc = openFileDialog.FileName
 
-            separator(0) = "\"
+            separator(0) = IO.Path.DirectorySeparatorChar
             strArr = fileLoc.Split(separator)
             m_filename = strArr(strArr.Length - 1)
 
