@@ -1,0 +1,38 @@
+Imports System.Security.Cryptography
+Imports System.Text
+
+''' <summary>
+''' Encrypts the licence keys and values of the settings file with AES under a fixed key and IV, so
+''' the same text always gives the same hexadecimal output and a key is found by encrypting its
+''' name. SecuritySetting uses another key.
+''' </summary>
+Public Class Security
+    Private m_aes As Aes = Aes.Create()
+
+    Public Sub New()
+        Me.New("TOP Update licence")
+    End Sub
+
+    Protected Sub New(ByVal strPassphrase As String)
+        Dim bytHash() As Byte = SHA256.Create().ComputeHash(Encoding.UTF8.GetBytes(strPassphrase))
+        m_aes.Key = bytHash
+        m_aes.IV = MD5.Create().ComputeHash(bytHash)
+    End Sub
+
+    Public Function Encrypt(ByVal strText As String) As String
+        Dim bytPlain() As Byte = Encoding.UTF8.GetBytes(strText)
+        Return BitConverter.ToString(m_aes.CreateEncryptor().TransformFinalBlock(bytPlain, 0, bytPlain.Length)).Replace("-", "")
+    End Function
+
+    ''' <summary>
+    ''' An absent key reads as "", and decrypts to "".
+    ''' </summary>
+    Public Function Decrypt(ByVal strText As String) As String
+        If strText = "" Then Return ""
+        Dim bytCipher(strText.Length \ 2 - 1) As Byte
+        For i As Integer = 0 To bytCipher.Length - 1
+            bytCipher(i) = Convert.ToByte(strText.Substring(i * 2, 2), 16)
+        Next
+        Return Encoding.UTF8.GetString(m_aes.CreateDecryptor().TransformFinalBlock(bytCipher, 0, bytCipher.Length))
+    End Function
+End Class
