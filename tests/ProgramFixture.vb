@@ -14,7 +14,7 @@ Public MustInherit Class ProgramFixture
     Protected Const AnyMember As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
     Protected ReadOnly ProgramFolder As String = Path.GetDirectoryName(GetType(frmRegister).Assembly.Location)
     Protected ReadOnly PatchFolder As String = Path.Combine(ProgramFolder, "Patches")
-    Protected ReadOnly WorkFolder As String = Path.Combine(Path.GetTempPath(), "topupdate-" & Guid.NewGuid().ToString("N"))
+    Protected ReadOnly WorkFolder As String = If(Environment.GetEnvironmentVariable("TOPUPDATE_CHILD"), Path.Combine(Path.GetTempPath(), "topupdate-" & Guid.NewGuid().ToString("N")))
     Protected ReadOnly Repository As String = WorkFolder & "/repository/"
     Protected ReadOnly ReportFolder As String = WorkFolder & "/reports/"
 

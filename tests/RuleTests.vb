@@ -1,0 +1,76 @@
+Imports MySql.Data.MySqlClient
+
+''' <summary>
+''' The rules that the jobs rest on: the settings file's encryption, DataAccessBase's table reading
+''' and the update script's error path.
+''' </summary>
+Public Class RuleTests
+    Inherits ProgramFixture
+
+    <Fact>
+    Public Sub SecurityClassesAreDeterministicReversibleIniTextAndKeyedApart()
+        Dim security As New Security
+        Dim setting As New SecuritySetting
+        For Each cipher As Security In {security, setting}
+            For Each strText In {"", "C001", "Main = Branch; [01] é 東京", New String("x"c, 100)}
+                Dim strEncrypted As String = cipher.Encrypt(strText)
+                Assert.Equal(strEncrypted, cipher.Encrypt(strText))
+                Assert.Equal(strText, cipher.Decrypt(strEncrypted))
+                Assert.DoesNotMatch("[=\r\n]", strEncrypted)
+            Next
+        Next
+        Assert.Equal("", security.Decrypt(""))
+        Assert.NotEqual(security.Encrypt("topupdate"), setting.Encrypt("topupdate"))
+        Dim strOther As String = ""
+        Record.Exception(Sub() strOther = setting.Decrypt(security.Encrypt("topupdate")))
+        Assert.NotEqual("topupdate", strOther)
+    End Sub
+
+    <Fact>
+    Public Sub DataAccessBaseReadsColumnTypesNullCellsAndEmptyResults()
+        WriteSettingsFile("C001.ini", "C001")
+        Sql("UPDATE COMPANY SET VERSION = NULL")
+        Using data As New DataAccessBase
+            Dim command As New MySqlCommand("SELECT REPOSITORY, VERSION, (SELECT COUNT(*) FROM COMPBRANCH) AS BRANCHES FROM COMPANY", data.Connection)
+            Dim table As DataTable = data.GetTableByReader(command)
+            Assert.Equal({GetType(String), GetType(String), GetType(Long)}, table.Columns.Cast(Of DataColumn).Select(Function(c) c.DataType))
+            Assert.Equal({Repository, DBNull.Value, 1L}, table.Rows(0).ItemArray)
+            Assert.Equal(ConnectionState.Closed, data.Connection.State)
+
+            data.MySqlCommand.CommandText = "SELECT TKOUTDIR FROM COMPBRANCH WHERE TKOUTDIR IS NULL"
+            table = data.GetTableByReader()
+            Assert.Equal("TKOUTDIR", table.Columns.Cast(Of DataColumn).Single().ColumnName)
+            Assert.Empty(table.Rows)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The program ends on a failing section, so the update runs in a child process: this test again,
+    ''' in the console runner, with TOPUPDATE_CHILD naming the work folder.
+    ''' </summary>
+    <Fact>
+    Public Sub AFailingScriptSectionGoesToErrListAndEndsTheProgram()
+        If Environment.GetEnvironmentVariable("TOPUPDATE_CHILD") IsNot Nothing Then
+            WriteSettingsFile("C001.ini", "C001")
+            WritePatch("2.1", String.Join(vbNewLine, "[UPDATETABLE]", "UPDATE COMPANY SET VERSION = '2.1';", "[UPDATETABLE]",
+                                          "UPDATE NO_SUCH_TABLE SET VERSION = '2.1';", "[PROCEDURE]", "CREATE PROCEDURE TOPUPDATE_VERSION() SELECT 1;", "[END]"))
+            Dim form As frmRegister = StartProgram()
+            Run(form, "CheckNewVersion")
+            Member(form, "cmdDownload").Enabled = True
+            Answer(Sub() Member(form, "cmdDownload").PerformClick(), DialogResult.Yes)
+            Return
+        End If
+        Dim child As New ProcessStartInfo("mono", "xunit.console.exe TOPUpdate.Tests.dll -noshadow -noappdomain -method " & GetType(RuleTests).FullName & ".AFailingScriptSectionGoesToErrListAndEndsTheProgram") With {
+            .WorkingDirectory = ProgramFolder, .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        child.EnvironmentVariables("TOPUPDATE_CHILD") = WorkFolder
+        Using process As Process = Process.Start(child)
+            Dim strOutput As String = process.StandardOutput.ReadToEnd() & process.StandardError.ReadToEnd()
+            Assert.True(process.WaitForExit(60000))
+            Assert.DoesNotContain("Finished:", strOutput)
+        End Using
+        Dim strErrors As String = File.ReadAllText(Path.Combine(ProgramFolder, "ErrList.txt"))
+        Assert.Contains("NO_SUCH_TABLE' doesn't exist" & vbNewLine & "At Line 3" & vbNewLine & "UPDATE NO_SUCH_TABLE", strErrors)
+        Assert.Equal("2.1", Sql("SELECT VERSION FROM COMPANY"))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM information_schema.ROUTINES WHERE ROUTINE_NAME = 'TOPUPDATE_VERSION'"))
+    End Sub
+End Class
