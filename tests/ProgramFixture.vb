@@ -63,8 +63,9 @@ Public MustInherit Class ProgramFixture
         Next
         ini.WriteString("Setting Database", "Server Name", "localhost")
         ini.WriteString("Setting Database", "Database Name", "TOP")
-        ini.WriteString("Setting Database", "User Name", New SecuritySetting().Encrypt("topupdate"))
-        ini.WriteString("Setting Database", "Password", New SecuritySetting().Encrypt("topupdate"))
+        Dim setting As New SecuritySetting
+        ini.WriteString("Setting Database", "User Name", setting.Encrypt("topupdate"))
+        ini.WriteString("Setting Database", "Password", setting.Encrypt("topupdate"))
         ini.WriteString("Setting Database", "Port", "3306")
         If boolDefault Then Call New IniFile(Path.Combine(ProgramFolder, "Default.ini")).WriteString("Default", "FileName", strName)
     End Sub
@@ -126,11 +127,13 @@ Public MustInherit Class ProgramFixture
     ''' </summary>
     Protected Shared Function Member(ByVal target As Object, ByVal strName As String) As Object
         Dim type As Type = target.GetType()
-        Do While type.GetField(strName, AnyMember) Is Nothing AndAlso type.GetProperty(strName, AnyMember) Is Nothing
+        Do
+            Dim field As FieldInfo = type.GetField(strName, AnyMember)
+            If field IsNot Nothing Then Return field.GetValue(target)
+            Dim [property] As PropertyInfo = type.GetProperty(strName, AnyMember)
+            If [property] IsNot Nothing Then Return [property].GetValue(target)
             type = type.BaseType
         Loop
-        If type.GetField(strName, AnyMember) IsNot Nothing Then Return type.GetField(strName, AnyMember).GetValue(target)
-        Return type.GetProperty(strName, AnyMember).GetValue(target)
     End Function
 
     Protected Shared Function Run(ByVal target As Object, ByVal strMethod As String) As Object
