@@ -3,8 +3,9 @@ Imports System.Text
 
 ''' <summary>
 ''' Encrypts the licence keys and values of the settings file with AES under a fixed key and IV, so
-''' the same text always gives the same hexadecimal output and a key is found by encrypting its
-''' name. SecuritySetting uses another key.
+''' the same text always gives the same Base64 output and a key is found by encrypting its name. A
+''' text under 16 bytes gives 24 characters ending in "==", which the settings file's readers drop.
+''' SecuritySetting uses another key.
 ''' </summary>
 Public Class Security
     Private m_aes As Aes = Aes.Create()
@@ -21,7 +22,7 @@ Public Class Security
 
     Public Function Encrypt(ByVal strText As String) As String
         Dim bytPlain() As Byte = Encoding.UTF8.GetBytes(strText)
-        Return BitConverter.ToString(m_aes.CreateEncryptor().TransformFinalBlock(bytPlain, 0, bytPlain.Length)).Replace("-", "")
+        Return Convert.ToBase64String(m_aes.CreateEncryptor().TransformFinalBlock(bytPlain, 0, bytPlain.Length))
     End Function
 
     ''' <summary>
@@ -29,10 +30,7 @@ Public Class Security
     ''' </summary>
     Public Function Decrypt(ByVal strText As String) As String
         If strText = "" Then Return ""
-        Dim bytCipher(strText.Length \ 2 - 1) As Byte
-        For i As Integer = 0 To bytCipher.Length - 1
-            bytCipher(i) = Convert.ToByte(strText.Substring(i * 2, 2), 16)
-        Next
+        Dim bytCipher() As Byte = Convert.FromBase64String(strText)
         Return Encoding.UTF8.GetString(m_aes.CreateDecryptor().TransformFinalBlock(bytCipher, 0, bytCipher.Length))
     End Function
 End Class

@@ -50,16 +50,15 @@ Public MustInherit Class ProgramFixture
     End Function
 
     ''' <summary>
-    ''' A settings file laid out as frmRegister.SetVariable and EntityGeneral read it: the licence keys
-    ''' in the section "", each key written without its last two characters and each value behind two
-    ''' more, and the database settings in "Setting Database". Default.ini names it when asked.
+    ''' A settings file written as frmRegister.cmdOk_Click writes it: the encrypted licence keys and
+    ''' values in the section "" and the database settings in "Setting Database". Default.ini names it
+    ''' when asked.
     ''' </summary>
     Protected Sub WriteSettingsFile(ByVal strName As String, ByVal strCompID As String, Optional ByVal boolDefault As Boolean = True)
         Dim security As New Security
         Dim ini As New IniFile(Path.Combine(ProgramFolder, strName))
         For Each pair In {({"COMPID", strCompID}), ({"SERIALNUMBER", "SN-" & strCompID}), ({"MACADDRESS", ""})}
-            Dim strKey As String = security.Encrypt(pair(0))
-            ini.WriteString("", strKey.Substring(0, strKey.Length - 2), "00" & security.Encrypt(pair(1)))
+            ini.WriteString("", security.Encrypt(pair(0)), security.Encrypt(pair(1)))
         Next
         ini.WriteString("Setting Database", "Server Name", "localhost")
         ini.WriteString("Setting Database", "Database Name", "TOP")

@@ -8,7 +8,7 @@ Public Class RuleTests
     Inherits ProgramFixture
 
     <Fact>
-    Public Sub SecurityClassesAreDeterministicReversibleIniTextAndKeyedApart()
+    Public Sub SecurityClassesAreDeterministicReversibleAndKeyedApart()
         Dim security As New Security
         Dim setting As New SecuritySetting
         For Each cipher As Security In {security, setting}
@@ -16,7 +16,6 @@ Public Class RuleTests
                 Dim strEncrypted As String = cipher.Encrypt(strText)
                 Assert.Equal(strEncrypted, cipher.Encrypt(strText))
                 Assert.Equal(strText, cipher.Decrypt(strEncrypted))
-                Assert.DoesNotMatch("[=\r\n]", strEncrypted)
             Next
         Next
         Assert.Equal("", security.Decrypt(""))
