@@ -49,7 +49,7 @@ Public Class JobTests
         WriteSettingsFile("Second.ini", "C002", False)
         Dim form As frmRegister = StartProgram()
         Assert.Empty(Answer(Sub() Member(form, "cmdLoadFile").PerformClick(), strFile:=Path.Combine(ProgramFolder, "Second.ini")))
-        Assert.Equal({"C002", "SN-C002", "localhost", "TOP", "3306"}, {"txtCompID", "txtSerialNumber", "txtServerName", "txtDatabaseName", "txtPort"}.Select(Function(f) CStr(Member(form, f).Text)))
+        Assert.Equal({"C002", "SN-C002", "localhost", "TOP", "3306"}, Texts(form, "txtCompID", "txtSerialNumber", "txtServerName", "txtDatabaseName", "txtPort"))
         Dim defaultFile As New IniFile(Path.Combine(ProgramFolder, "Default.ini"))
         Assert.Equal("Second.ini", defaultFile.GetString("Default", "FileName"))
 
@@ -65,7 +65,7 @@ Public Class JobTests
         Dim pages As Object = Member(form, "RadPageView1")
         Assert.True(pages.Pages(1).Enabled)
         Assert.Same(pages.Pages(1), pages.SelectedPage)
-        Assert.Equal({"C001", "SN-C001", "localhost", "TOP", "3306"}, {"txtCompID", "txtSerialNumber", "txtServerName", "txtDatabaseName", "txtPort"}.Select(Function(f) CStr(Member(form, f).Text)))
+        Assert.Equal({"C001", "SN-C001", "localhost", "TOP", "3306"}, Texts(form, "txtCompID", "txtSerialNumber", "txtServerName", "txtDatabaseName", "txtPort"))
         Assert.Equal(ReportFolder, Member(form, "strTKOutDir"))
         Assert.Equal(Repository, form.txtFolder.Text)
     End Sub
@@ -81,7 +81,7 @@ Public Class JobTests
 
         Assert.True(Run(form, "CheckNewVersion"))
         Assert.Equal({"2.1", "2.1.zip", CStr(File.GetLastWriteTime(Path.Combine(PatchFolder, "2.1.zip")).Date)},
-                     {"txtVersion", "txtFileName", "txtPatch"}.Select(Function(f) CStr(Member(form, f).Text)))
+                     Texts(form, "txtVersion", "txtFileName", "txtPatch"))
         File.Delete(Path.Combine(PatchFolder, "2.0.zip"))
         Run(form, "UpdatePatchStatus")
         Assert.False(Run(form, "CheckNewVersion"))

@@ -135,6 +135,10 @@ Public MustInherit Class ProgramFixture
         Loop
     End Function
 
+    Protected Shared Function Texts(ByVal form As Object, ByVal ParamArray fields() As String) As IEnumerable(Of String)
+        Return fields.Select(Function(f) CStr(Member(form, f).Text))
+    End Function
+
     Protected Shared Function Run(ByVal target As Object, ByVal strMethod As String) As Object
         Return target.GetType().GetMethod(strMethod, AnyMember).Invoke(target, Nothing)
     End Function
