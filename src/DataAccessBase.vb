@@ -82,11 +82,10 @@ Public Class DataAccessBase
         Get
             If Me.m_MySqlConnection Is Nothing Then
                 Dim objEntity As EntityGeneral = New EntityGeneral
+                objEntity.IniFileRegisterPath = New IniFile(My.Application.Info.DirectoryPath & "\\" & objEntity.filename)
                 Dim ConnString As String = ""
 
-                Me.m_MySqlConnection.ConnectionString = "Data Source=" & objEntity.servername & "; User ID=" & objEntity.username & "; Password=" & objEntity.password & "; Initial Catalog=" & objEntity.databasename & ""
-
-                ConnString = Me.m_MySqlConnection.ConnectionString
+                ConnString = "Data Source=" & objEntity.servername & "; User ID=" & objEntity.username & "; Password=" & objEntity.password & "; Initial Catalog=" & objEntity.databasename & ""
 
                 Me.m_MySqlConnection = New MySqlConnection(ConnString)
             End If
@@ -192,22 +191,21 @@ Public Class DataAccessBase
             End If
 
             dtrData.Close()
-            ' The connection is closed after loading; later calls reopen it through the state
-            ' check.
-            Me.m_MySqlCommand.Connection.Close()
 
             Return dtbTable
         Catch ex As Exception
             Throw
 
         Finally
-
+            ' The connection is closed after loading, unless it holds this instance's transaction;
+            ' later calls reopen it through the state check.
+            If Not Me.InTransactionState AndAlso Me.m_MySqlTrans Is Nothing Then Me.m_MySqlCommand.Connection.Close()
         End Try
     End Function
 
     ''' <summary>
-    ''' Uses the caller's command; its connection is closed and its parameters cleared even when
-    ''' reading throws.
+    ''' Uses the caller's command; its connection is closed, unless the command belongs to a
+    ''' transaction, and its parameters cleared even when reading throws.
     ''' </summary>
     Public Overridable Function GetTableByReader(ByVal p_SqlCommand As MySqlCommand) As DataTable
         Try
@@ -238,14 +236,14 @@ Public Class DataAccessBase
             End If
 
             dtrData.Close()
-            p_SqlCommand.Connection.Close()
+            If p_SqlCommand.Transaction Is Nothing Then p_SqlCommand.Connection.Close()
 
             Return dtbTable
         Catch ex As Exception
             Throw
 
         Finally
-            p_SqlCommand.Connection.Close()
+            If p_SqlCommand.Transaction Is Nothing Then p_SqlCommand.Connection.Close()
             p_SqlCommand.Parameters.Clear()
         End Try
     End Function
@@ -257,6 +255,9 @@ Public Class DataAccessBase
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                Me.m_MySqlCommand.Dispose()
+                ' A connection shared with the caller's transaction stays open for that transaction.
+                If Not Me.InTransactionState Then Me.m_MySqlConnection.Dispose()
             End If
         End If
         Me.disposedValue = True

@@ -312,7 +312,6 @@ Partial Class frmRegister
         '
         Me.txtUserName.Location = New System.Drawing.Point(120, 62)
         Me.txtUserName.Name = "txtUserName"
-        Me.txtUserName.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.txtUserName.Size = New System.Drawing.Size(140, 20)
         Me.txtUserName.TabIndex = 31
         '

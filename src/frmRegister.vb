@@ -330,7 +330,7 @@ Public Class frmRegister
             cmd.CommandText = "SELECT TKOUTDIR FROM COMPBRANCH LIMIT 1"
             cmd.CommandType = CommandType.Text
             dtTable = da.GetTableByReader(cmd)
-            strTKOutDir = dtTable.Rows(0).Item(0)
+            strTKOutDir = If(IsDBNull(dtTable.Rows(0).Item(0)), "", dtTable.Rows(0).Item(0))
         End Using
     End Sub
     Private Sub GetRepository()

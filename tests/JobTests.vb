@@ -68,6 +68,9 @@ Public Class JobTests
         Assert.Equal({"C001", "SN-C001", "localhost", "TOP", "3306"}, Texts(form, "txtCompID", "txtSerialNumber", "txtServerName", "txtDatabaseName", "txtPort"))
         Assert.Equal(ReportFolder, Member(form, "strTKOutDir"))
         Assert.Equal(Repository, form.txtFolder.Text)
+
+        Sql("UPDATE COMPBRANCH SET TKOUTDIR = NULL")
+        Assert.Equal(Repository, StartProgram().txtFolder.Text)
     End Sub
 
     <Fact>

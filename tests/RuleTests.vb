@@ -41,6 +41,20 @@ Public Class RuleTests
             Assert.Equal("TKOUTDIR", table.Columns.Cast(Of DataColumn).Single().ColumnName)
             Assert.Empty(table.Rows)
         End Using
+
+        Dim transaction As New DataAccessBase
+        Using transaction
+            transaction.BeginTransaction()
+            transaction.MySqlCommand.CommandText = "UPDATE COMPANY SET VERSION = '2.2'"
+            transaction.ExecuteNonQueryCommand()
+            transaction.MySqlCommand.CommandText = "SELECT VERSION FROM COMPANY"
+            Assert.Equal("2.2", transaction.GetTableByReader().Rows(0)(0))
+            Dim command As New MySqlCommand("SELECT VERSION FROM COMPANY", transaction.Connection, transaction.Transaction)
+            Assert.Equal("2.2", transaction.GetTableByReader(command).Rows(0)(0))
+            transaction.CommitTransaction()
+        End Using
+        Assert.Equal(ConnectionState.Closed, transaction.Connection.State)
+        Assert.Equal("2.2", Sql("SELECT VERSION FROM COMPANY"))
     End Sub
 
     ''' <summary>
