@@ -281,6 +281,8 @@ Public Class frmRegister
                 Exit Sub
             End If
             frmUpdateTOPVersion.ShowDialog()
+            ' The next update gets a new window, whose Load prepares it again.
+            frmUpdateTOPVersion.Dispose()
         End If
     End Sub
     Private Sub UpdatePatchStatus()

@@ -33,8 +33,8 @@ Public Class frmUpdateTOPVersion
                     MessageBox.Show("Download & Update TOP Completed", "Download & Update TOP", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
                 End If
-                Me.Close()
             End If
+            Me.Close()
         End If
     End Sub
 
@@ -76,7 +76,7 @@ Public Class frmUpdateTOPVersion
                         strScript = strScript & vbNewLine & arlResult(intSkip + i)
                     End If
                 Next
-                FunctionUpdateTable(strScript, intSkip)
+                If intEnd >= intSkip Then FunctionUpdateTable(strScript, intSkip)
                 intSkip = intLine + 1
             End If
         Next
@@ -160,6 +160,7 @@ Public Class frmUpdateTOPVersion
                 End With
                 .Start()
                 .WaitForExit()
+                If .ExitCode <> 0 Then Throw New IOException("Unrar.exe could not extract " & m_strFileName)
                 .Dispose()
             End With
             Application.DoEvents()
@@ -271,7 +272,7 @@ Public Class frmUpdateTOPVersion
             oStream.Close()
             ProgressBar1.Value = 0
             Return True
-        Catch e As UnauthorizedAccessException
+        Catch e As Exception
             MessageBox.Show(e.Message, "Error Download File", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             m_boolErr = True
             Return False

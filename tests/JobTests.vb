@@ -93,7 +93,8 @@ Public Class JobTests
     <Fact>
     Public Sub UpdateVersionDownloadsExtractsRunsTheScriptAndCopiesTheReports()
         WriteSettingsFile("C001.ini", "C001")
-        WritePatch("2.1", String.Join(vbNewLine, "[UPDATETABLE]", "UPDATE COMPANY", "SET VERSION = '2.1';", "[PROCEDURE]",
+        WritePatch("2.1", String.Join(vbNewLine, "[UPDATETABLE]", "UPDATE COMPANY", "SET VERSION = '2.1';",
+                                      "INSERT INTO COMPBRANCH (TKOUTDIR) VALUES ('branch 2');", "[UPDATETABLE]", "[PROCEDURE]",
                                       "CREATE PROCEDURE TOPUPDATE_VERSION()", "BEGIN", "SELECT VERSION FROM COMPANY;", "END", "[END]",
                                       "UPDATE COMPANY SET VERSION = 'after end';"))
         File.WriteAllText(Repository & "Old.txt", "")
@@ -105,11 +106,18 @@ Public Class JobTests
         Assert.Equal({"Are You Sure To Update Version ?"}, Answer(Sub() Member(form, "cmdDownload").PerformClick(), DialogResult.No))
         Assert.True(File.Exists(Repository & "Old.txt"))
 
+        Member(form, "txtVersion").Text = "2.2"
+        Assert.Equal({"Are You Sure To Update Version ?", "Sequence contains no matching element"},
+                     Answer(Sub() Member(form, "cmdDownload").PerformClick(), DialogResult.Yes))
+        Assert.True(File.Exists(Repository & "Old.txt"))
+        Member(form, "txtVersion").Text = "2.1"
+
         Assert.Equal({"Are You Sure To Update Version ?", "Download & Update TOP Completed"},
                      Answer(Sub() Member(form, "cmdDownload").PerformClick(), DialogResult.Yes))
         Assert.Equal({"2.1.zip", "Update Report", "Update TOP"},
                      Directory.GetFileSystemEntries(Repository).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
         Assert.Equal("2.1", Sql("SELECT VERSION FROM COMPANY"))
+        Assert.Equal(2L, Sql("SELECT COUNT(*) FROM COMPBRANCH"))
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM information_schema.ROUTINES WHERE ROUTINE_NAME = 'TOPUPDATE_VERSION'"))
         Assert.Equal("report 2.1", File.ReadAllText(ReportFolder & "Sales.rpt"))
         Assert.Equal("custom 2.1", File.ReadAllText(ReportFolder & "ReportCustom/Custom.rpt"))

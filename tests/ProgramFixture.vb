@@ -139,6 +139,23 @@ Public MustInherit Class ProgramFixture
         Return fields.Select(Function(f) CStr(Member(form, f).Text))
     End Function
 
+    Protected ReadOnly Property InChild As Boolean = Environment.GetEnvironmentVariable("TOPUPDATE_CHILD") IsNot Nothing
+
+    ''' <summary>
+    ''' Runs a test of this class again in a child process, the console runner in the program's
+    ''' folder, with TOPUPDATE_CHILD naming this work folder. True when the child ended, within a
+    ''' minute, without finishing the test.
+    ''' </summary>
+    Protected Function EndedInChild(ByVal strMethod As String) As Boolean
+        Dim child As New ProcessStartInfo("mono", "xunit.console.exe TOPUpdate.Tests.dll -noshadow -noappdomain -method " & Me.GetType().FullName & "." & strMethod) With {
+            .WorkingDirectory = ProgramFolder, .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        child.EnvironmentVariables("TOPUPDATE_CHILD") = WorkFolder
+        Using process As Process = Process.Start(child)
+            Dim strOutput As String = process.StandardOutput.ReadToEnd() & process.StandardError.ReadToEnd()
+            Return process.WaitForExit(60000) AndAlso Not strOutput.Contains("Finished:")
+        End Using
+    End Function
+
     Protected Shared Function Run(ByVal target As Object, ByVal strMethod As String) As Object
         Return target.GetType().GetMethod(strMethod, AnyMember).Invoke(target, Nothing)
     End Function

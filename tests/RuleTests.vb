@@ -2,7 +2,7 @@ Imports MySql.Data.MySqlClient
 
 ''' <summary>
 ''' The rules that the jobs rest on: the settings file's encryption, DataAccessBase's table reading
-''' and the update script's error path.
+''' and the update's error paths.
 ''' </summary>
 Public Class RuleTests
     Inherits ProgramFixture
@@ -58,32 +58,41 @@ Public Class RuleTests
     End Sub
 
     ''' <summary>
-    ''' The program ends on a failing section, so the update runs in a child process: this test again,
-    ''' in the console runner, with TOPUPDATE_CHILD naming the work folder.
+    ''' The program ends on these paths, so each runs in a child process (see EndedInChild).
     ''' </summary>
     <Fact>
     Public Sub AFailingScriptSectionGoesToErrListAndEndsTheProgram()
-        If Environment.GetEnvironmentVariable("TOPUPDATE_CHILD") IsNot Nothing Then
+        If InChild Then
             WriteSettingsFile("C001.ini", "C001")
             WritePatch("2.1", String.Join(vbNewLine, "[UPDATETABLE]", "UPDATE COMPANY SET VERSION = '2.1';", "[UPDATETABLE]",
                                           "UPDATE NO_SUCH_TABLE SET VERSION = '2.1';", "[PROCEDURE]", "CREATE PROCEDURE TOPUPDATE_VERSION() SELECT 1;", "[END]"))
-            Dim form As frmRegister = StartProgram()
-            Run(form, "CheckNewVersion")
-            Member(form, "cmdDownload").Enabled = True
-            Answer(Sub() Member(form, "cmdDownload").PerformClick(), DialogResult.Yes)
+            UpdateBehindTheCheck()
             Return
         End If
-        Dim child As New ProcessStartInfo("mono", "xunit.console.exe TOPUpdate.Tests.dll -noshadow -noappdomain -method " & GetType(RuleTests).FullName & ".AFailingScriptSectionGoesToErrListAndEndsTheProgram") With {
-            .WorkingDirectory = ProgramFolder, .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        child.EnvironmentVariables("TOPUPDATE_CHILD") = WorkFolder
-        Using process As Process = Process.Start(child)
-            Dim strOutput As String = process.StandardOutput.ReadToEnd() & process.StandardError.ReadToEnd()
-            Assert.True(process.WaitForExit(60000))
-            Assert.DoesNotContain("Finished:", strOutput)
-        End Using
+        Assert.True(EndedInChild(NameOf(AFailingScriptSectionGoesToErrListAndEndsTheProgram)))
         Dim strErrors As String = File.ReadAllText(Path.Combine(ProgramFolder, "ErrList.txt"))
         Assert.Contains("NO_SUCH_TABLE' doesn't exist" & vbNewLine & "At Line 3" & vbNewLine & "UPDATE NO_SUCH_TABLE", strErrors)
         Assert.Equal("2.1", Sql("SELECT VERSION FROM COMPANY"))
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM information_schema.ROUTINES WHERE ROUTINE_NAME = 'TOPUPDATE_VERSION'"))
+    End Sub
+
+    <Fact>
+    Public Sub AnArchiveThatCannotBeExtractedEndsTheProgramBeforeTheScript()
+        If InChild Then
+            WriteSettingsFile("C001.ini", "C001")
+            File.WriteAllText(Path.Combine(PatchFolder, "2.1.zip"), "not an archive")
+            UpdateBehindTheCheck()
+            Return
+        End If
+        Assert.True(EndedInChild(NameOf(AnArchiveThatCannotBeExtractedEndsTheProgramBeforeTheScript)))
+        Assert.Equal("2.0", Sql("SELECT VERSION FROM COMPANY"))
+        Assert.False(File.Exists(ReportFolder & "ReportVersion.ini"))
+    End Sub
+
+    Private Sub UpdateBehindTheCheck()
+        Dim form As frmRegister = StartProgram()
+        Run(form, "CheckNewVersion")
+        Member(form, "cmdDownload").Enabled = True
+        Answer(Sub() Member(form, "cmdDownload").PerformClick(), DialogResult.Yes)
     End Sub
 End Class
