@@ -29,7 +29,7 @@ Public Class frmRegister
         Dim k As Integer
         Dim strbranchNo As String
         Dim strbranchName As String
-        Dim strbranchCC As String
+        Dim strbranchKey As String
         Dim strMacAddress As String
 
         If txtCompID.Text = "" Then
@@ -118,15 +118,15 @@ Public Class frmRegister
         Next
         strbranchNo = ""
         strbranchName = ""
-        strbranchCC = ""
+        strbranchKey = ""
         ' Branch columns are looked up by their encrypted names, so Encrypt has to give the same
         ' output for the same input. With branch "01" named "Main", the key is
         ' Encrypt("01BRANCHNAME") and the value is Encrypt("01Main").
         For k = 0 To dtTable.dtTableBranch.Rows.Count - 1
             strbranchNo = m_security.Decrypt(dtTable.dtTableBranch.Rows(k).Item(m_security.Encrypt("BRANCHNO")))
-            strbranchCC = strbranchNo & "BRANCHNAME"
+            strbranchKey = strbranchNo & "BRANCHNAME"
             strbranchName = strbranchNo & m_security.Decrypt(dtTable.dtTableBranch.Rows(k).Item(m_security.Encrypt("BRANCHNAME")))
-            m_RegisterFile.WriteString("", m_security.Encrypt(strbranchCC), m_security.Encrypt(strbranchName))
+            m_RegisterFile.WriteString("", m_security.Encrypt(strbranchKey), m_security.Encrypt(strbranchName))
         Next
         ' Server, database name and port are stored as plain text. User name and password are
         ' encrypted with SecuritySetting, which is a different class from the Security used for
@@ -398,17 +398,17 @@ Public Class frmRegister
     ''' </summary>
     Private Sub CheckIniFile()
         Dim strline As String
-        Dim li As Int16 = 0
+        Dim intSettingsFiles As Int16 = 0
         Dim fileEntries As String() = IO.Directory.GetFileSystemEntries(My.Application.Info.DirectoryPath & "\\")
         Try
             For Each strline In fileEntries
                 Application.DoEvents()
 
                 If InStr(strline, "Default.ini") = 0 And InStr(strline, ".ini") > 0 Then
-                    li = li + 1
+                    intSettingsFiles = intSettingsFiles + 1
                 End If
             Next
-            If li <= 1 Then
+            If intSettingsFiles <= 1 Then
 
                 cmdLoadFile.Visible = False
             Else

@@ -27,7 +27,7 @@ Public Class frmUpdateTOPVersion
                 DeleteFile()
                 ProcessExtractFile()
                 ProcessUpdateTOP()
-                ProcessCopyRepor()
+                ProcessCopyReport()
                 If Not m_boolErr Then
                     UpdatePatchStatus()
                     MessageBox.Show("Download & Update TOP Completed", "Download & Update TOP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -172,7 +172,7 @@ Public Class frmUpdateTOPVersion
         End Try
     End Sub
 
-    Private Sub ProcessCopyRepor()
+    Private Sub ProcessCopyReport()
         Try
             If Directory.Exists(m_strSourceFolderReport) Then
                 RadLabel1.Text = "Copy Report To Folder " & m_strDestinationFolderReport
@@ -245,7 +245,7 @@ Public Class frmUpdateTOPVersion
     End Sub
 
     Private Function DownloadFile() As Boolean
-        Dim dd As Integer, oStream As System.IO.FileStream = Nothing
+        Dim intByteCount As Integer, oStream As System.IO.FileStream = Nothing
         Dim objModule As New LicSoapClient
         Dim strFolder As String = frmRegister.txtFolder.Text
         Dim objBytes() As Byte
@@ -260,10 +260,10 @@ Public Class frmUpdateTOPVersion
             ProgressBar1.Maximum = CInt((objBytes.Length / 100) + 1000)
 
             For i As Long = 0 To sizeOb - 1
-                dd += 1
-                If dd = 100 Then
+                intByteCount += 1
+                If intByteCount = 100 Then
                     ProgressBar1.Value += 1
-                    dd = 0
+                    intByteCount = 0
                 End If
                 oStream.WriteByte(objBytes(CInt(i)))
             Next
@@ -286,7 +286,7 @@ Public Class frmUpdateTOPVersion
     Private Sub DeleteFile()
         Dim oDir As System.IO.DirectoryInfo
         Dim strFile As String, strFiles() As String
-        Dim StrDesdstinationFile As String
+        Dim strDestinationFile As String
 
         Try
             ' Grab Directory Map:
@@ -297,9 +297,9 @@ Public Class frmUpdateTOPVersion
             Next
             strFiles = System.IO.Directory.GetFileSystemEntries(frmRegister.txtFolder.Text)
             For Each strFile In strFiles
-                StrDesdstinationFile = Replace(strFile, frmRegister.txtFolder.Text, "")
+                strDestinationFile = Replace(strFile, frmRegister.txtFolder.Text, "")
 
-                If StrDesdstinationFile <> frmRegister.txtFileName.Text Then
+                If strDestinationFile <> frmRegister.txtFileName.Text Then
                     IO.File.Delete(strFile)
                 End If
             Next
