@@ -26,10 +26,6 @@ Public Class DataAccessBase
 
         Me.m_MySqlCommand.CommandType = CommandType.Text
         Me.m_MySqlCommand.Connection = Me.m_MySqlConnection
-        ' The field is already set, so this returns the same connection object assigned just
-        ' above.
-        Me.m_MySqlCommand.Connection = Me.Connection
-        Me.m_MySqlCommand.CommandType = CommandType.Text
 
         Me.m_MySqlCommand.Parameters.Clear()
     End Sub
@@ -83,9 +79,7 @@ Public Class DataAccessBase
             If Me.m_MySqlConnection Is Nothing Then
                 Dim objEntity As EntityGeneral = New EntityGeneral
                 objEntity.IniFileRegisterPath = New IniFile(My.Application.Info.DirectoryPath & "\\" & objEntity.filename)
-                Dim ConnString As String = ""
-
-                ConnString = "Data Source=" & objEntity.servername & "; User ID=" & objEntity.username & "; Password=" & objEntity.password & "; Initial Catalog=" & objEntity.databasename & ""
+                Dim ConnString As String = "Data Source=" & objEntity.servername & "; User ID=" & objEntity.username & "; Password=" & objEntity.password & "; Initial Catalog=" & objEntity.databasename
 
                 Me.m_MySqlConnection = New MySqlConnection(ConnString)
             End If

@@ -1,7 +1,3 @@
-Imports System.Data.SqlClient
-Imports System.Configuration
-Imports System.Data.OleDb
-
 Public Class EntityGeneral
     Public IniFileDefaultFile As New IniFile(My.Application.Info.DirectoryPath & "\\Default.ini")
     ''' <summary>

@@ -11,7 +11,6 @@ Public Class frmRegister
     Public strPassword As String
     Public strPort As String
 
-    Dim strStatus As String
     Dim strTKOutDir As String
     Dim strRepository As String
     Private m_security As New Security
@@ -21,7 +20,7 @@ Public Class frmRegister
 
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         Dim service As TOPWebServiceLic.LicSoapClient
-        Dim dtTable As New TOPWebServiceLic.dtTableSet
+        Dim dtTable As TOPWebServiceLic.dtTableSet
         Dim i As Integer
         Dim j As Integer
         Dim ii As Integer
@@ -72,8 +71,6 @@ Public Class frmRegister
         ' FILENAME or MACADDRESS. Only row 0 of the company table is rewritten.
         For i = 0 To dtTable.dtTableCompany.Columns.Count - 1
 
-            dtTable.dtTableCompany.Columns(i).ColumnName = dtTable.dtTableCompany.Columns(i).ColumnName
-
             If dtTable.dtTableCompany.Rows.Count > 0 Then
                 If UCase(m_security.Decrypt(dtTable.dtTableCompany.Columns(i).ColumnName)) = "FILENAME" Then
                     ' The settings file is named after the decrypted FILENAME value plus ".ini",
@@ -94,7 +91,6 @@ Public Class frmRegister
             End If
         Next
         For ii = 0 To dtTable.dtTableBranch.Columns.Count - 1
-            dtTable.dtTableBranch.Columns(ii).ColumnName = dtTable.dtTableBranch.Columns(ii).ColumnName
             If dtTable.dtTableBranch.Rows.Count > 0 Then
                 dtTable.dtTableBranch.Rows(0).Item(ii) = Convert.ToString(dtTable.dtTableBranch.Rows(0).Item(ii))
             End If
@@ -163,10 +159,8 @@ Public Class frmRegister
 
         Dim nics() As System.Net.NetworkInformation.NetworkInterface
         Dim sMacAddress As String = String.Empty
-        Dim adapter As System.Net.NetworkInformation.NetworkInterface = Nothing
+        Dim adapter As System.Net.NetworkInformation.NetworkInterface
         Dim sMac As String
-        sMac = ""
-        sMacAddress = ""
         nics = System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces()
 
         For Each adapter In nics
@@ -177,7 +171,6 @@ Public Class frmRegister
                 End If
             End If
         Next
-        adapter = Nothing
         Return sMacAddress
     End Function
     Public Sub DeleteFilesFromFolders(ByVal sourcePath As String)
@@ -193,7 +186,6 @@ Public Class frmRegister
     Private Function CheckLicense() As String
         Dim service As New TOPWebServiceLic.LicSoapClient
         Dim strStatus As String
-        Dim m_security As New Security
         SetVariable()
         strStatus = service.CheckLicense(strUserWeb & "||" & strPasswordWeb & "||" & strCompID & "||" & strSerialNumber & "||" & strMacAddress)
         Return strStatus
@@ -205,9 +197,7 @@ Public Class frmRegister
     Private Function CheckNewVersion() As Boolean
         Dim service As New TOPWebServiceLic.LicSoapClient
         Dim dtResult As DataTable
-        Dim m_security As New Security
         Dim boolNewVersion As Boolean
-        dtResult = New DataTable
 
         SetVariable()
 
@@ -291,7 +281,6 @@ Public Class frmRegister
         service.UpdateStatusPatch(strCompID & "||" & txtVersion.Text)
     End Sub
     Private Sub frmRegister_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim oEntityGeneral As New EntityGeneral
         ' This runs before the file check so that Load File is shown or hidden on both branches.
         CheckIniFile()
         fileLoc = My.Application.Info.DirectoryPath & "\\" & m_entitygeneral.filename
@@ -325,7 +314,7 @@ Public Class frmRegister
     Private Sub GetReportDirectory()
         Dim cmd As New MySql.Data.MySqlClient.MySqlCommand
         Using da As New DataAccessBase
-            Dim dtTable As New DataTable
+            Dim dtTable As DataTable
 
 
             cmd.Connection = da.Connection
@@ -338,7 +327,7 @@ Public Class frmRegister
     Private Sub GetRepository()
         Dim cmd As New MySql.Data.MySqlClient.MySqlCommand
         Using da As New DataAccessBase
-            Dim dtTable As New DataTable
+            Dim dtTable As DataTable
 
 
             cmd.Connection = da.Connection

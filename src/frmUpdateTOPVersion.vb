@@ -1,6 +1,4 @@
-Imports System.Runtime.InteropServices
 Imports System.IO
-Imports System.Data.OleDb
 Imports MySql.Data.MySqlClient
 Imports TOPUpdate.TOPWebServiceLic
 
@@ -16,7 +14,6 @@ Public Class frmUpdateTOPVersion
     Dim inifile As IniFile
     Dim m_strFolderUnrar As String = My.Application.Info.DirectoryPath & "\\Unrar.exe"
     Dim m_fileReportVersion As String
-    Dim m_strStatus As String = "1"
     Dim m_boolErr As Boolean = False
     Dim m_boolLoad As Boolean = False
 
@@ -87,7 +84,6 @@ Public Class frmUpdateTOPVersion
         Dim objSr As System.IO.StreamReader = Nothing
         Dim arlResult As New List(Of String)
         Dim strCurrentLine As String
-        Dim strScriptTemp As String = ""
 
         Try
             objSr = New System.IO.StreamReader(m_strFolderFileUpdateTOP)
@@ -111,7 +107,6 @@ Public Class frmUpdateTOPVersion
     End Function
 
     Private Function FunctionUpdateTable(ByVal strScript As String, ByVal intLine As Long) As Boolean
-        Dim boolHaving As Boolean = False
         Dim cmdInsert As New MySqlCommand
         Using objData As New DataAccessBase
             Try
@@ -190,7 +185,7 @@ Public Class frmUpdateTOPVersion
     Private Sub GetReportDirectory()
         Dim cmdSelect As New MySqlCommand
         Using objData As New DataAccessBase
-            Dim dtResult As New DataTable
+            Dim dtResult As DataTable
 
             cmdSelect.Connection = objData.Connection
             cmdSelect.CommandText = "SELECT TKOUTDIR FROM COMPBRANCH LIMIT 1"
@@ -255,17 +250,15 @@ Public Class frmUpdateTOPVersion
             objBytes = objModule.UpdateNewVersion(frmRegister.strUserWeb & "||" & frmRegister.strPasswordWeb & "||" & frmRegister.strCompID & "||" & frmRegister.strSerialNumber & "||" & frmRegister.strMacAddress & "||" & frmRegister.txtVersion.Text)
             oStream = System.IO.File.Open(strFolder & frmRegister.txtFileName.Text, System.IO.FileMode.Create, System.IO.FileAccess.Write)
 
-            Dim sizeOb As Long
-            sizeOb = objBytes.Length
             ProgressBar1.Maximum = CInt((objBytes.Length / 100) + 1000)
 
-            For i As Long = 0 To sizeOb - 1
+            For i As Long = 0 To objBytes.Length - 1
                 intByteCount += 1
                 If intByteCount = 100 Then
                     ProgressBar1.Value += 1
                     intByteCount = 0
                 End If
-                oStream.WriteByte(objBytes(CInt(i)))
+                oStream.WriteByte(objBytes(i))
             Next
 
             oStream.Flush()
@@ -317,7 +310,7 @@ Public Class frmUpdateTOPVersion
     Private Sub GetVersion()
         Dim cmdSelect As New MySqlCommand
         Using objData As New DataAccessBase
-            Dim dtResult As New DataTable
+            Dim dtResult As DataTable
 
             cmdSelect.Connection = objData.Connection
             cmdSelect.CommandText = "SELECT VERSION FROM COMPANY LIMIT 1"
