@@ -1,5 +1,5 @@
 ''' <summary>
-''' One test a job of shared/JOBS.md, through the program's own forms.
+''' One test for each thing the program does, through its own forms.
 ''' </summary>
 Public Class JobTests
     Inherits ProgramFixture
