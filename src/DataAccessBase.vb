@@ -230,7 +230,6 @@ Public Class DataAccessBase
             End If
 
             dtrData.Close()
-            If p_SqlCommand.Transaction Is Nothing Then p_SqlCommand.Connection.Close()
 
             Return dtbTable
         Catch ex As Exception
